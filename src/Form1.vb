@@ -1054,6 +1054,9 @@ Public Class Form1
 
                     '=================== 文字設定を更新及び表示レイヤを新規取得 ==========
                 End If
+                sCngLayerG = sLayerG
+                sCngLayerY = sLayerY
+                iCngLnType = iLnType
 
                 Call TextOprtn()
 
