@@ -66,6 +66,8 @@ Friend Class Work
 
     Public Sub New(ParamArray records() As String)
         Directory.CreateDirectory(Dir)
+        ' Mono's file dialog opens on the desktop folder and refuses to save while it is missing.
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
         For Each f In {"建具略号.txt", "注釈略号.txt", "DATA1.ini", "DATA2.ini", "DATA3.ini", "DATA4.ini"}
             File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, f), Path.Combine(Dir, f))
         Next
