@@ -29,19 +29,19 @@ Partial Class Form6
         '
         Me.Label1.Location = New System.Drawing.Point(16, 15)
         Me.Label1.Name = "Label1"
-        Me.Label1.Size = New System.Drawing.Size(270, 36)
+        Me.Label1.Size = New System.Drawing.Size(310, 36)
         Me.Label1.Text = "試用期間が終了しました。" & vbCrLf & "引き続き使用するにはライセンスキーを入力してください。"
         '
         'Button1
         '
-        Me.Button1.Location = New System.Drawing.Point(20, 75)
+        Me.Button1.Location = New System.Drawing.Point(40, 75)
         Me.Button1.Name = "Button1"
         Me.Button1.Size = New System.Drawing.Size(120, 23)
         Me.Button1.Text = "終了する"
         '
         'Button2
         '
-        Me.Button2.Location = New System.Drawing.Point(160, 75)
+        Me.Button2.Location = New System.Drawing.Point(180, 75)
         Me.Button2.Name = "Button2"
         Me.Button2.Size = New System.Drawing.Size(120, 23)
         Me.Button2.Text = "ライセンスキー入力"
@@ -50,7 +50,7 @@ Partial Class Form6
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 12.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(300, 120)
+        Me.ClientSize = New System.Drawing.Size(340, 120)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.Button1)
         Me.Controls.Add(Me.Button2)

@@ -2,16 +2,6 @@ Imports System.IO
 Imports ClosedXML.Excel
 
 Public Class ExcelTests
-    Private Shared Function Run(w As Work, numbering As Boolean, ParamArray answers() As Action(Of Form)) As Answers
-        Dim f = Read(Ok)
-        f.RadioButton1.Checked = Not numbering
-        f.RadioButton2.Checked = numbering
-        Run = New Answers(answers)
-        Using Run
-            Invoke(f, "Button1_Click")
-        End Using
-    End Function
-
     Private Shared Function Book(w As Work, sheet As String) As String
         Dim p = Path.Combine(w.Dir, "book.xlsx")
         Using wb As New XLWorkbook
@@ -25,7 +15,7 @@ Public Class ExcelTests
     Public Sub AggregateGoesIntoANewWorkbook()
         Using w As New Work(JwcModeTests.Five)
             Dim p = Path.Combine(w.Dir, "new.xlsx")
-            Run(w, False, Check("CheckBox1"), Click("Button1"), Ok, FilePath(p))
+            Run(Read(Ok), False, Check("CheckBox1"), Click("Button1"), Ok, FilePath(p))
             Using wb As New XLWorkbook(p)
                 Dim ws = wb.Worksheet("建具集計")
                 Assert.Equal({"記号", "番号", "注釈", "個数"}, ws.Range("A1:D1").Cells().Select(Function(c) c.GetString()))
@@ -42,7 +32,7 @@ Public Class ExcelTests
     <Fact>
     Public Sub CancelledSaveKeepsNoWorkbook()
         Using w As New Work(JwcModeTests.Five)
-            Dim a = Run(w, False, Check("CheckBox1"), Click("Button1"), Ok, FilePath(Nothing), FilePath(Nothing), Ok)
+            Dim a = Run(Read(Ok), False, Check("CheckBox1"), Click("Button1"), Ok, FilePath(Nothing), FilePath(Nothing), Ok)
             Assert.Contains("データは保存されませんでした。", a.All)
             Assert.Empty(Directory.GetFiles(w.Dir, "*.xls*"))
         End Using
@@ -52,7 +42,7 @@ Public Class ExcelTests
     Public Sub NumberingGoesIntoTheNamedSheetOfAnExistingWorkbook()
         Using w As New Work(JwcModeTests.Five)
             Dim p = Book(w, "集計")
-            Run(w, True, Click("Button1"), Check("CheckBox1"), Click("Button2"), FilePath(p),
+            Run(Read(Ok), True, Click("Button1"), Check("CheckBox1"), Click("Button2"), FilePath(p),
                 Click("Button1", "TextBox1", "集計", "TextBox2", "B3"), Ok)
             Using wb As New XLWorkbook(p)
                 Assert.Equal(1, wb.Worksheets.Count)
@@ -71,7 +61,7 @@ Public Class ExcelTests
     Public Sub MissingSheetIsAddedAndATwoLetterColumnIsRead()
         Using w As New Work(JwcModeTests.Five)
             Dim p = Book(w, "集計")
-            Run(w, False, Check("CheckBox1"), Click("Button2"), FilePath(p),
+            Run(Read(Ok), False, Check("CheckBox1"), Click("Button2"), FilePath(p),
                 Click("Button1", "TextBox1", "一覧", "TextBox2", "AB12"), Ok)
             Using wb As New XLWorkbook(p)
                 Assert.Equal("old", wb.Worksheet("集計").Cell("E5").GetString())

@@ -117,6 +117,18 @@ Friend Module Helpers
         GetType(Form1).GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(f, {Nothing, EventArgs.Empty})
     End Sub
 
+    ''' <summary>
+    ''' Runs Form1's OK for the aggregate or the numbering job, answering its windows.
+    ''' </summary>
+    Function Run(f As Form1, numbering As Boolean, ParamArray answers() As Action(Of Form)) As Answers
+        f.RadioButton1.Checked = Not numbering
+        f.RadioButton2.Checked = numbering
+        Run = New Answers(answers)
+        Using Run
+            Invoke(f, "Button1_Click")
+        End Using
+    End Function
+
     ReadOnly Property Ok As Action(Of Form) = Sub(f) f.Close()
 
     Function Click(button As String, ParamArray boxes() As String) As Action(Of Form)

@@ -111,12 +111,7 @@ Public Class JwcModeTests
     <Fact>
     Public Sub AggregateGroupsByCodeOrderThenNumberWithCounts()
         Using w As New Work(Five)
-            Dim f = Read(Ok)
-            f.RadioButton1.Checked = True
-            Dim a As New Answers
-            Using a
-                Invoke(f, "Button1_Click")
-            End Using
+            Dim a = Run(Read(Ok), False)
             Assert.Contains("AW：1 ×2|AW：2|AW：3a|SD：1|", a.All)
         End Using
     End Sub
@@ -125,11 +120,7 @@ Public Class JwcModeTests
     Public Sub NumberingSavesSettingsAndRewritesTheFile()
         Using w As New Work(Five)
             Dim f = Read(Ok)
-            f.RadioButton2.Checked = True
-            Dim a As New Answers(Click("Button1"))
-            Using a
-                Invoke(f, "Button1_Click")
-            End Using
+            Dim a = Run(f, True, Click("Button1"))
             Assert.Contains("AW：01|AW：02|AW：03|AW：04|SD：01|", a.All)
             Assert.Equal({"True", "False", "1", "3", "True", "False"}, w.Lines("DATA4.ini"))
             Dim head = Work.Header.Split(vbLf(0)).Skip(1).Take(8)
@@ -143,16 +134,11 @@ Public Class JwcModeTests
     <Fact>
     Public Sub NumberingInThreeDigitsBelowWithAnOutOfRangeTextType()
         Using w As New Work(Symbol(1000, 1000, "AW", "1"), Symbol(3000, 1000, "AW", "1"))
-            Dim f = Read(Ok)
-            f.RadioButton2.Checked = True
-            Dim a As New Answers(Sub(d)
-                                     CType(d, Form3).RadioButton2.Checked = True
-                                     CType(d, Form3).RadioButton4.Checked = True
-                                     Click("Button1", "TextBox1", "8", "TextBox2", "11")(d)
-                                 End Sub)
-            Using a
-                Invoke(f, "Button1_Click")
-            End Using
+            Dim a = Run(Read(Ok), True, Sub(d)
+                                            CType(d, Form3).RadioButton2.Checked = True
+                                            CType(d, Form3).RadioButton4.Checked = True
+                                            Click("Button1", "TextBox1", "8", "TextBox2", "11")(d)
+                                        End Sub)
             Assert.Contains("文字種は現在の設定とします。", a.All)
             Assert.Equal({"False", "True", "8", "11", "False", "True"}, w.Lines("DATA4.ini"))
             Dim lines = w.Lines("JWC_TEMP.TXT")
@@ -166,10 +152,7 @@ Public Class JwcModeTests
         Using w As New Work(Five)
             Dim before = w.Lines("JWC_TEMP.TXT")
             Dim f = Read(Ok)
-            f.RadioButton2.Checked = True
-            Using New Answers(Click("Button2"))
-                Invoke(f, "Button1_Click")
-            End Using
+            Run(f, True, Click("Button2"))
             Assert.Equal(before, w.Lines("JWC_TEMP.TXT"))
             Assert.Equal({"True", "False", "1", "1", "True", "False"}, w.Lines("DATA4.ini"))
             Assert.True(f.IsDisposed)
