@@ -107,10 +107,18 @@ Friend Module Helpers
     ''' </summary>
     Function Read(ParamArray answers() As Action(Of Form)) As Form1
         Dim f As New Form1
-        Using a As New Answers(answers)
+        Scan(f, answers)
+        Return f
+    End Function
+
+    ''' <summary>
+    ''' Runs Form1's TextIn, answering its windows.
+    ''' </summary>
+    Function Scan(f As Form1, ParamArray answers() As Action(Of Form)) As Answers
+        Scan = New Answers(answers)
+        Using Scan
             f.TextIn()
         End Using
-        Return f
     End Function
 
     Sub Invoke(f As Form1, handler As String)

@@ -40,11 +40,7 @@ Public Class JwcModeTests
     <Fact>
     Public Sub TextInFindsSymbolsAndReportsCounts()
         Using w As New Work(Five)
-            Dim a As New Answers
-            Using a
-                Dim f As New Form1
-                f.TextIn()
-            End Using
+            Dim a = Scan(New Form1)
             Assert.Contains("①建具略号：5個", a.All)
             Assert.Contains("②建具番号：5個", a.All)
             Assert.Contains("③建具注釈：1個", a.All)
@@ -55,11 +51,8 @@ Public Class JwcModeTests
     <Fact>
     Public Sub TextInWithoutSymbolsSaysSoAndCloses()
         Using w As New Work("ci 1000 1000 500")
-            Dim a As New Answers
             Dim f As New Form1
-            Using a
-                f.TextIn()
-            End Using
+            Dim a = Scan(f)
             Assert.Contains("建具記号が選択されていません。", a.All)
             Assert.True(f.IsDisposed)
         End Using
@@ -76,10 +69,7 @@ Public Class JwcModeTests
     <InlineData(0, 0, 899, False)>
     Public Sub SymbolNeedsMidpointNearCentreAndLengthNearDiameter(dx As Integer, dy As Integer, len As Integer, found As Boolean)
         Using w As New Work($" {1000 + dx - len / 2} {1000 + dy} {1000 + dx + len / 2} {1000 + dy}", "ci 1000 1000 500")
-            Dim a As New Answers
-            Using a
-                Call New Form1().TextIn()
-            End Using
+            Dim a = Scan(New Form1)
             Assert.Equal(found, a.All.Contains("類似図形数：1"))
         End Using
     End Sub
@@ -97,10 +87,7 @@ Public Class JwcModeTests
     <InlineData(-400, 0, "FD", "0 0 0")>
     Public Sub TextSideAndDistanceMakeCodeNumberOrAnnotation(tx As Integer, ty As Integer, text As String, counts As String)
         Using w As New Work(" 500 1000 1500 1000", "ci 1000 1000 500", $"ch {1000 + tx} {1000 + ty} 1 0 ""{text}")
-            Dim a As New Answers
-            Using a
-                Call New Form1().TextIn()
-            End Using
+            Dim a = Scan(New Form1)
             Dim c = counts.Split(" "c)
             Assert.Contains($"①建具略号：{c(0)}個", a.All)
             Assert.Contains($"②建具番号：{c(1)}個", a.All)
