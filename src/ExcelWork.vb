@@ -52,9 +52,15 @@ Public Class ExcelWork
         CellsL = TopCellName
 
         Dim IROX, IROYex As Integer
-        ' When TopCellName is empty, nothing is written and nothing is saved.
+        ' When TopCellName is empty, nothing is written or saved, and Excel is closed.
         If CellsL = "" Then
-            '何もしない
+            '何も書かずにEXCELを閉じる
+            Marshal.ReleaseComObject(XlSheets)
+            XlBook.Close(False)
+            Marshal.ReleaseComObject(XlBook)
+            Marshal.ReleaseComObject(XlBooks)
+            XlApp.Quit()
+            Marshal.ReleaseComObject(XlApp)
         Else
             ' Only one- or two-letter column names are parsed. "B3" gives column index 2 and row
             ' text "3"; "AB12" gives 1*26+2 = 28 and row text "12".
@@ -307,16 +313,15 @@ Public Class ExcelWork
         If Form1.SaveFileDialog1.ShowDialog() = DialogResult.OK Then
             '「保存ボタン」がクリックされたとき、名前を付けてパスに保存
             XlBook.SaveAs(Form1.SaveFileDialog1.FileName)
-        ElseIf Form1.SaveFileDialog1.ShowDialog() = DialogResult.No Then
-            If Form1.SaveFileDialog1.ShowDialog() = DialogResult.OK Then
-                '「保存ボタン」がクリックされたとき、名前を付けてパスに保存
-                XlBook.SaveAs(Form1.SaveFileDialog1.FileName)
-            End If
+        ElseIf Form1.SaveFileDialog1.ShowDialog() = DialogResult.OK Then
+            '「保存ボタン」がクリックされたとき、名前を付けてパスに保存
+            XlBook.SaveAs(Form1.SaveFileDialog1.FileName)
         Else
             'キャンセルがクリックされたとき
             MessageBox.Show("データは保存されませんでした。", "注意")
         End If
 Error_Save:
+        If Err.Number <> 0 Then MessageBox.Show("データは保存されませんでした。" & vbCrLf & Err.Description, "注意")
 
         ' Anything not saved through SaveAs is discarded here.
         XlBook.Close(SaveChanges:=False)

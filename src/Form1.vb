@@ -258,7 +258,7 @@ Public Class Form1
             If Strings.Left(s, 2) = "lg" Then sLayerG = Strings.Right(s, 1)
             If Strings.Left(s, 2) = "ly" Then sLayerY = Strings.Right(s, 1)
             If Strings.Left(s, 2) = "lc" Then iLnType = Strings.Right(s, 1)
-            If Strings.Left(s, 2) = "cn" Then iTxtType = Strings.Right(s, 1)
+            If Strings.Left(s, 2) = "cn" Then iTxtType = Mid(s, 3)
         Next iElm
 
         '========線種や文字種等の初期作業===========
@@ -740,10 +740,12 @@ Public Class Form1
         ReDim stKigou3(LNum)
         If ReadFlg = True Then
             cc3 = 0
+            Dim bGrouped(LNum) As Boolean
 
             ' Grouping order is the order of codes in 建具略号.txt, then numbers 0 to 1000, then
-            ' detection order. Symbols whose code is not in the file, or whose number fits none of
-            ' the forms, are not copied into stKigou2.
+            ' the spellings of a number (1, 01, 1A) in the order first detected, then detection
+            ' order. Symbols whose code is not in the file, or whose number fits none of the
+            ' forms, are not copied into stKigou2.
             For Each s In sArrayC
                 sWord = s
                 cc1 = 0
@@ -755,10 +757,13 @@ Public Class Form1
                             ' A number matches cc1 written plainly, padded to 2 or 3 digits, or
                             ' followed by one letter. With Option Compare Text, "[A-Z]" also
                             ' accepts lower case, so "12b" matches cc1 = 12.
-                            If stKigou(jdg_i).Number = cc1.ToString Or
+                            ' One pass takes only the spelling of its first match.
+                            If (stKigou(jdg_i).Number = cc1.ToString Or
                                     stKigou(jdg_i).Number = Format(cc1, "00") Or
                                     stKigou(jdg_i).Number = Format(cc1, "000") Or
-                                    stKigou(jdg_i).Number Like sWord2 Then
+                                    stKigou(jdg_i).Number Like sWord2) And Not bGrouped(jdg_i) AndAlso
+                                    (m = 0 OrElse stKigou(jdg_i).Number = stKigou2(cc3 - 1).Number) Then
+                                bGrouped(jdg_i) = True
                                 stKigou2(cc3).Number = stKigou(jdg_i).Number
                                 stKigou2(cc3).Code = stKigou(jdg_i).Code
                                 stKigou2(cc3).Annot = stKigou(jdg_i).Annot
@@ -774,11 +779,14 @@ Public Class Form1
                             End If
                         End If
                     Next
-                    cc1 = cc1 + 1
+                    ' The same cc1 is tried again until a pass takes nothing.
+                    If m = 0 Then cc1 = cc1 + 1
                     ' Only numbers 0 to 1000 are tried.
                     If cc1 > 1000 Then Exit Do
                 Loop
             Next
+            ' Only the entries copied above are counted and listed.
+            LNum = cc3 - 1
             ' This pass walks backwards and copies each entry's DplNum onto the previous entry
             ' when code and number agree. Every member of a run then holds the run's largest
             ' index, which is count − 1. For example, three "AW 1" entries go 0,1,2 → 2,2,2 and
@@ -858,6 +866,7 @@ Public Class Form1
                         End If
                     Else
                         frmDialog2.ShowDialog()
+                        frmDialog2.GetFlg(wjudg)
                         If wjudg = 1 Then
                             Dim customExcel5 As New ExcelWork
                             customExcel5.iRow = UBound(stKigou3)
@@ -980,7 +989,8 @@ Public Class Form1
                         End If
                     Next
                 Next
-                ' Write mode lists every symbol without merging duplicates.
+                ' Only the symbols numbered above are listed, each on its own.
+                LNum = cc3 - 1
                 ReDim sListPnt(LNum)
                 For jdg_i = 0 To LNum
                     sListPnt(jdg_i) = stKigou2(jdg_i).Code & "：" & stKigou2(jdg_i).Number
@@ -1022,6 +1032,7 @@ Public Class Form1
                             End If
                         Else
                             frmDialog2.ShowDialog()
+                            frmDialog2.GetFlg(wjudg)
                             If wjudg = 1 Then
                                 Dim customExcel5 As New ExcelWork
                                 customExcel5.iRow = LNum

@@ -29,12 +29,32 @@ Public Class ExcelTests
         End Using
     End Sub
 
-    <Fact>
-    Public Sub CancelledSaveKeepsNoWorkbook()
+    ' After a cancel the save dialog comes once more; a cancel there, or a failing save, is reported.
+    <Theory>
+    <InlineData(Nothing, False)>
+    <InlineData("new.xlsx", True)>
+    <InlineData("missing/new.xlsx", False)>
+    Public Sub SaveIsOfferedAgainAfterACancelAndAnUnsavedBookIsReported(second As String, saved As Boolean)
         Using w As New Work(JwcModeTests.Five)
-            Dim a = Run(Read(Ok), False, Check("CheckBox1"), Click("Button1"), Ok, FilePath(Nothing), FilePath(Nothing), Ok)
-            Assert.Contains("データは保存されませんでした。", a.All)
-            Assert.Empty(Directory.GetFiles(w.Dir, "*.xls*"))
+            Dim p = If(second Is Nothing, Nothing, Path.Combine(w.Dir, second))
+            Dim a = Run(Read(Ok), False, Check("CheckBox1"), Click("Button1"), Ok, FilePath(Nothing), FilePath(p), Ok)
+            Assert.Equal(saved, Directory.GetFiles(w.Dir, "*.xls*").Any())
+            Assert.Equal(Not saved, a.All.Contains("データは保存されませんでした。"))
+        End Using
+    End Sub
+
+    ' Choosing a new workbook when the dialog comes back after a cancelled open dialog.
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub NewWorkbookCanBeChosenAfterTheOpenDialogIsCancelled(numbering As Boolean)
+        Using w As New Work(JwcModeTests.Five)
+            Dim p = Path.Combine(w.Dir, "new.xlsx")
+            Dim steps As New List(Of Action(Of Form))
+            If numbering Then steps.Add(Click("Button1"))
+            steps.AddRange({Check("CheckBox1"), Click("Button2"), FilePath(Nothing), Click("Button1"), Ok, FilePath(p)})
+            Run(Read(Ok), numbering, steps.ToArray())
+            Assert.True(File.Exists(p))
         End Using
     End Sub
 

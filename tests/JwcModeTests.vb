@@ -103,6 +103,25 @@ Public Class JwcModeTests
         End Using
     End Sub
 
+    ' 1, 1A and 01 share a number group but are different numbers.
+    <Fact>
+    Public Sub AggregateCountsEachNumberOfAGroupApart()
+        Using w As New Work(Symbol(1000, 1000, "AW", "1"), Symbol(3000, 1000, "AW", "1A"), Symbol(5000, 1000, "AW", "01"), Symbol(7000, 1000, "AW", "1"))
+            Dim a = Run(Read(Ok), False)
+            Assert.Contains("|AW：1 ×2|AW：1A|AW：01|", a.All)
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData(False, "AW：1 ×2|AW：2|AW：3a|SD：1")>
+    <InlineData(True, "AW：01|AW：02|AW：03|AW：04|SD：01")>
+    Public Sub SymbolsWithAnUnknownCodeAreLeftOutOfTheList(numbering As Boolean, list As String)
+        Using w As New Work(Five.Append(Symbol(11000, 1000, "ZZ", "4")).ToArray())
+            Dim a = Run(Read(Ok), numbering, Click("Button1"))
+            Assert.Equal(list.Split("|"c), a.Forms.OfType(Of Form4).Single().ListBox1.Items.Cast(Of String))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub NumberingSavesSettingsAndRewritesTheFile()
         Using w As New Work(Five)
@@ -131,6 +150,18 @@ Public Class JwcModeTests
             Dim lines = w.Lines("JWC_TEMP.TXT")
             Assert.Equal("cn0", lines(5))
             Assert.Equal({"ch 780.487804878049 650 1 0 ""008", "ch 2780.48780487805 650 1 0 ""009", "#"}, lines.Skip(lines.Length - 3))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NumberingKeepsATwoDigitTextTypeOfTheFile()
+        Using w As New Work(Symbol(1000, 1000, "AW", "1"))
+            File.WriteAllText(Path.Combine(w.Dir, "JWC_TEMP.TXT"), Work.Header.Replace("cn3", "cn10") & Symbol(1000, 1000, "AW", "1") & vbLf)
+            Dim a = Run(Read(Ok), True, Click("Button1"))
+            Assert.DoesNotContain("文字種は現在の設定とします。", a.All)
+            Dim lines = w.Lines("JWC_TEMP.TXT")
+            Assert.Equal("cn10", lines(5))
+            Assert.Equal("ch 512.195121951219 1000 1 0 ""01", lines(lines.Length - 2))
         End Using
     End Sub
 
