@@ -155,7 +155,7 @@ Public Class JwcModeTests
 
     <Fact>
     Public Sub NumberingKeepsATwoDigitTextTypeOfTheFile()
-        Using w As New Work(Symbol(1000, 1000, "AW", "1"))
+        Using w As New Work
             File.WriteAllText(Path.Combine(w.Dir, "JWC_TEMP.TXT"), Work.Header.Replace("cn3", "cn10") & Symbol(1000, 1000, "AW", "1") & vbLf)
             Dim a = Run(Read(Ok), True, Click("Button1"))
             Assert.DoesNotContain("文字種は現在の設定とします。", a.All)
