@@ -82,22 +82,17 @@ Public Class Form1
     ''' </summary>
     Function LayerSep(ByVal sLayerScale As String) As String()
         Dim iLyr(15) As Integer
-        Dim iLength As Integer
         Dim sLyr(15) As String
         Dim m As Integer
-        iLength = sLayerScale.Length
-        m = 0
         iLyr(0) = sLayerScale.IndexOf(" ", 2)
         For m = 1 To 15
             iLyr(m) = sLayerScale.IndexOf(" ", iLyr(m - 1) + 1)
         Next m
-        m = 0
         For m = 0 To 14
             sLyr(m) = sLayerScale.Substring(iLyr(m) + 1, iLyr(m + 1) - iLyr(m) - 1)
         Next m
-        m = 15
         ' The last field keeps its leading space, which Val ignores.
-        sLyr(m) = sLayerScale.Substring(iLyr(m))
+        sLyr(15) = sLayerScale.Substring(iLyr(15))
         LayerSep = sLyr
     End Function
 
@@ -299,34 +294,26 @@ Public Class Form1
         For iElm = 0 To LNum
             s = sArrayJ(iElm)
             If Strings.Left(s, 3) = "hcw" Then
-                LNum2 = s.Length
-                iLn = 0
                 ' "hcw"/"hch" lines carry 10 values after a three-character tag, for text types 1
                 ' to 10. The last value keeps its leading space.
                 iSt(0) = s.IndexOf(" ", 3)
                 For iLn = 1 To 9
                     iSt(iLn) = s.IndexOf(" ", iSt(iLn - 1) + 1)
                 Next iLn
-                iLn = 0
                 For iLn = 1 To 9
                     sCW(iLn - 1) = s.Substring(iSt(iLn - 1) + 1, iSt(iLn) - iSt(iLn - 1) - 1)
                 Next iLn
-                iLn = 10
-                sCW(9) = s.Substring(iSt(iLn - 1))
+                sCW(9) = s.Substring(iSt(9))
             End If
             If Strings.Left(s, 3) = "hch" Then
-                LNum2 = s.Length
-                iLn = 0
                 iSt(0) = s.IndexOf(" ", 3)
                 For iLn = 1 To 9
                     iSt(iLn) = s.IndexOf(" ", iSt(iLn - 1) + 1)
                 Next iLn
-                iLn = 0
                 For iLn = 1 To 9
                     sCH(iLn - 1) = s.Substring(iSt(iLn - 1) + 1, iSt(iLn) - iSt(iLn - 1) - 1)
                 Next iLn
-                iLn = 10
-                sCH(9) = s.Substring(iSt(iLn - 1))
+                sCH(9) = s.Substring(iSt(9))
             End If
         Next iElm
 
@@ -353,19 +340,16 @@ Public Class Form1
                 s = sArrayJ(iElm)
                 If Strings.Left(s, 1) = " " And Strings.Left(s, 2) <> " " Then
                     LNum2 = Len(s)
-                    iLn = 0
                     ' InStr is 1-based, and each piece keeps its trailing space. Val ignores it.
                     iSt(0) = InStr(1, s, " ")
                     For iLn = 1 To 3
                         iSt(iLn) = InStr(iSt(iLn - 1) + 1, s, " ")
                     Next iLn
-                    iLn = 0
                     sAry(0) = Strings.Left(s, iSt(0))
                     For iLn = 1 To 3
                         sAry(iLn) = Mid(s, iSt(iLn - 1) + 1, iSt(iLn) - iSt(iLn - 1))
                     Next iLn
-                    iLn = 4
-                    sAry(4) = Strings.Right(s, LNum2 - iSt(iLn - 1))
+                    sAry(4) = Strings.Right(s, LNum2 - iSt(3))
                     stLine(LoopNum).StPoint.ptX = Val(sAry(1))
                     stLine(LoopNum).StPoint.ptY = Val(sAry(2))
                     stLine(LoopNum).EnPoint.ptX = Val(sAry(3))
@@ -400,7 +384,6 @@ Public Class Form1
                 s = sArrayJ(iElm)
                 If Strings.Left(s, 2) = "ci" Then
                     LNum2 = Len(s)
-                    iLn = 0
                     iSt(0) = InStr(1, s, " ")
                     For iLn = 1 To 2
                         iSt(iLn) = InStr(iSt(iLn - 1) + 1, s, " ")
@@ -408,8 +391,7 @@ Public Class Form1
                     For iLn = 1 To 2
                         sAry(iLn) = Mid(s, iSt(iLn - 1) + 1, iSt(iLn) - iSt(iLn - 1))
                     Next iLn
-                    iLn = 3
-                    sAry(3) = Strings.Right(s, LNum2 - iSt(iLn - 1))
+                    sAry(3) = Strings.Right(s, LNum2 - iSt(2))
                     ' Only records with exactly three values after the tag become circles. Records
                     ' with more fields after the radius are skipped.
                     If InStr(1, sAry(3), " ") = 0 Then
@@ -447,7 +429,6 @@ Public Class Form1
                 s = sArrayJ(iElm)
                 If Strings.Left(s, 2) = "ch" Then
                     LNum2 = Len(s)
-                    iLn = 0
                     iSt(0) = InStr(1, s, " ")
                     For iLn = 1 To 4
                         iSt(iLn) = InStr(iSt(iLn - 1) + 1, s, " ")
@@ -455,9 +436,8 @@ Public Class Form1
                     For iLn = 1 To 4
                         sAry(iLn) = Mid(s, iSt(iLn - 1) + 1, iSt(iLn) - iSt(iLn - 1))
                     Next iLn
-                    iLn = 5
                     ' The extra −1 drops the quote character that precedes the text.
-                    sAry(5) = Strings.Right(s, LNum2 - iSt(iLn - 1) - 1)
+                    sAry(5) = Strings.Right(s, LNum2 - iSt(4) - 1)
                     stMoji(LoopNum).ptX = Val(sAry(1))
                     stMoji(LoopNum).ptY = Val(sAry(2))
                     stMoji(LoopNum).EchMoji = sAry(5)
