@@ -582,7 +582,7 @@ Public Class Form1
         Dim LeftPntY As Double
         Dim CntPnt(2) As Double
         Dim acad As AutoCAD.AcadApplication
-        Dim i32i As Integer
+        Dim iLast As Integer
         If ACADflg = 0 Then
 
             '=========予め設定されているデータの削除=======
@@ -590,11 +590,11 @@ Public Class Form1
 
             ' This shifts every line up by one, which drops the first line and shortens the array
             ' by one.
-            i32i = UBound(sArrayJ)
-            For i = 0 To i32i - 1
+            iLast = UBound(sArrayJ)
+            For i = 0 To iLast - 1
                 sArrayJ(i) = sArrayJ(i + 1)
             Next i
-            ReDim Preserve sArrayJ(i32i - 1)
+            ReDim Preserve sArrayJ(iLast - 1)
             Dim Lp2 As Integer
             Lp2 = 0
             LNum = UBound(sArrayJ)
@@ -676,7 +676,7 @@ Public Class Form1
                     ' Records use the same "ch x y a b "text" layout that TextIn reads. The
                     ' leading quote is written here because TextIn drops one character before the
                     ' text.
-                    sArrayJ(LNum) = ("ch " & CStr(LeftPntX) & " " & LeftPntY & " " & 1 & " " & 0 & " " & Chr(34) & sWord)
+                    sArrayJ(LNum) = ("ch " & LeftPntX & " " & LeftPntY & " " & 1 & " " & 0 & " " & Chr(34) & sWord)
                     ReDim Preserve sArrayJ(LNum + 1)
                 Else
                     CntPnt(0) = LeftPntX
