@@ -697,7 +697,6 @@ Public Class Form1
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim sWord As String
         Dim sWord2 As String
         Dim LNum As Integer
         Dim m As Integer
@@ -727,13 +726,12 @@ Public Class Form1
             ' order. Symbols whose code is not in the file, or whose number fits none of the
             ' forms, are not copied into stKigou2.
             For Each s In sArrayC
-                sWord = s
                 cc1 = 0
                 Do
                     sWord2 = cc1.ToString & "[A-Z]"
                     m = 0
                     For jdg_i = 0 To LNum
-                        If stKigou(jdg_i).Code = sWord Then
+                        If stKigou(jdg_i).Code = s Then
                             ' A number matches cc1 written plainly, padded to 2 or 3 digits, or
                             ' followed by one letter. With Option Compare Text, "[A-Z]" also
                             ' accepts lower case, so "12b" matches cc1 = 12.
@@ -819,26 +817,21 @@ Public Class Form1
                 frmDialog2.ShowDialog()
                 frmDialog2.GetFlg(wjudg)
                 If wjudg = 1 Then
-                    Dim customExcel5 As New ExcelWork
+                    Dim customExcel As New ExcelWork
                     ' iRow is the last index of stKigou3, one less than the row count.
-                    customExcel5.iRow = UBound(stKigou3)
-                    Call customExcel5.ExcelNew()
+                    customExcel.iRow = UBound(stKigou3)
+                    Call customExcel.ExcelNew()
                 ElseIf wjudg = 2 Then
-                    Dim result5 As DialogResult = frmDialog2.OpenFileDialog1.ShowDialog()
-                    If result5 = System.Windows.Forms.DialogResult.OK Then
+                    If frmDialog2.OpenFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                         FileName = frmDialog2.OpenFileDialog1.FileName
                         frmDialog5.ShowDialog()
                         If frmDialog5.Cancelflg = 0 Then
-                            Dim strWord04 As String
-                            Dim strWord05 As String
-                            Dim customExcel5 As New ExcelWork
-                            strWord04 = frmDialog5.TextBox1.Text
-                            strWord05 = frmDialog5.TextBox2.Text
-                            customExcel5.sPath = FileName
-                            customExcel5.iRow = UBound(stKigou3)
-                            customExcel5.SheetName = strWord04
-                            customExcel5.TopCellName = strWord05
-                            Call customExcel5.ExcelOpen()
+                            Dim customExcel As New ExcelWork
+                            customExcel.sPath = FileName
+                            customExcel.iRow = UBound(stKigou3)
+                            customExcel.SheetName = frmDialog5.TextBox1.Text
+                            customExcel.TopCellName = frmDialog5.TextBox2.Text
+                            Call customExcel.ExcelOpen()
                         Else
                             Call Purge()
                             Me.Close()
@@ -848,25 +841,20 @@ Public Class Form1
                         frmDialog2.ShowDialog()
                         frmDialog2.GetFlg(wjudg)
                         If wjudg = 1 Then
-                            Dim customExcel5 As New ExcelWork
-                            customExcel5.iRow = UBound(stKigou3)
-                            Call customExcel5.ExcelNew()
+                            Dim customExcel As New ExcelWork
+                            customExcel.iRow = UBound(stKigou3)
+                            Call customExcel.ExcelNew()
                         ElseIf wjudg = 2 Then
-                            Dim result6 As DialogResult = frmDialog2.OpenFileDialog1.ShowDialog()
-                            If result6 = System.Windows.Forms.DialogResult.OK Then
+                            If frmDialog2.OpenFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                                 FileName = frmDialog2.OpenFileDialog1.FileName
                                 frmDialog5.ShowDialog()
                                 If frmDialog5.Cancelflg = 0 Then
-                                    Dim strWord04 As String
-                                    Dim strWord05 As String
-                                    Dim customExcel5 As New ExcelWork
-                                    strWord04 = frmDialog5.TextBox1.Text
-                                    strWord05 = frmDialog5.TextBox2.Text
-                                    customExcel5.sPath = FileName
-                                    customExcel5.iRow = UBound(stKigou3)
-                                    customExcel5.SheetName = strWord04
-                                    customExcel5.TopCellName = strWord05
-                                    Call customExcel5.ExcelOpen()
+                                    Dim customExcel As New ExcelWork
+                                    customExcel.sPath = FileName
+                                    customExcel.iRow = UBound(stKigou3)
+                                    customExcel.SheetName = frmDialog5.TextBox1.Text
+                                    customExcel.TopCellName = frmDialog5.TextBox2.Text
+                                    Call customExcel.ExcelOpen()
                                 Else
                                     Call Purge()
                                     Me.Close()
@@ -948,10 +936,9 @@ Public Class Form1
                 ' and two digits, each code gets "01", "02" and so on. Format pads but does not
                 ' truncate, so 100 with "00" stays "100".
                 For Each s In sArrayC
-                    sWord = s
                     m = StartNum
                     For jdg_i = 0 To LNum
-                        If stKigou(jdg_i).Code = sWord Then
+                        If stKigou(jdg_i).Code = s Then
                             If KetaNum = 2 Then
                                 stKigou2(cc3).Number = Format(m, "00")
                             ElseIf KetaNum = 3 Then
@@ -985,26 +972,21 @@ Public Class Form1
                     frmDialog2.ShowDialog()
                     frmDialog2.GetFlg(wjudg)
                     If wjudg = 1 Then
-                        Dim customExcel5 As New ExcelWork
+                        Dim customExcel As New ExcelWork
                         ' In write mode every entry is listed, so the last index is LNum.
-                        customExcel5.iRow = LNum
-                        Call customExcel5.ExcelNew()
+                        customExcel.iRow = LNum
+                        Call customExcel.ExcelNew()
                     ElseIf wjudg = 2 Then
-                        Dim result5 As DialogResult = frmDialog2.OpenFileDialog1.ShowDialog()
-                        If result5 = System.Windows.Forms.DialogResult.OK Then
+                        If frmDialog2.OpenFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                             FileName = frmDialog2.OpenFileDialog1.FileName
                             frmDialog5.ShowDialog()
                             If frmDialog5.Cancelflg = 0 Then
-                                Dim strWord04 As String
-                                Dim strWord05 As String
-                                Dim customExcel5 As New ExcelWork
-                                strWord04 = frmDialog5.TextBox1.Text
-                                strWord05 = frmDialog5.TextBox2.Text
-                                customExcel5.sPath = FileName
-                                customExcel5.iRow = LNum
-                                customExcel5.SheetName = strWord04
-                                customExcel5.TopCellName = strWord05
-                                Call customExcel5.ExcelOpen()
+                                Dim customExcel As New ExcelWork
+                                customExcel.sPath = FileName
+                                customExcel.iRow = LNum
+                                customExcel.SheetName = frmDialog5.TextBox1.Text
+                                customExcel.TopCellName = frmDialog5.TextBox2.Text
+                                Call customExcel.ExcelOpen()
                             Else
                                 MessageBox.Show("番号の書き出しは完了しています。",
                                                             "注意", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -1014,25 +996,20 @@ Public Class Form1
                             frmDialog2.ShowDialog()
                             frmDialog2.GetFlg(wjudg)
                             If wjudg = 1 Then
-                                Dim customExcel5 As New ExcelWork
-                                customExcel5.iRow = LNum
-                                Call customExcel5.ExcelNew()
+                                Dim customExcel As New ExcelWork
+                                customExcel.iRow = LNum
+                                Call customExcel.ExcelNew()
                             ElseIf wjudg = 2 Then
-                                Dim result6 As DialogResult = frmDialog2.OpenFileDialog1.ShowDialog()
-                                If result6 = System.Windows.Forms.DialogResult.OK Then
+                                If frmDialog2.OpenFileDialog1.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                                     FileName = frmDialog2.OpenFileDialog1.FileName
                                     frmDialog5.ShowDialog()
                                     If frmDialog5.Cancelflg = 0 Then
-                                        Dim strWord04 As String
-                                        Dim strWord05 As String
-                                        Dim customExcel5 As New ExcelWork
-                                        strWord04 = frmDialog5.TextBox1.Text
-                                        strWord05 = frmDialog5.TextBox2.Text
-                                        customExcel5.sPath = FileName
-                                        customExcel5.iRow = LNum
-                                        customExcel5.SheetName = strWord04
-                                        customExcel5.TopCellName = strWord05
-                                        Call customExcel5.ExcelOpen()
+                                        Dim customExcel As New ExcelWork
+                                        customExcel.sPath = FileName
+                                        customExcel.iRow = LNum
+                                        customExcel.SheetName = frmDialog5.TextBox1.Text
+                                        customExcel.TopCellName = frmDialog5.TextBox2.Text
+                                        Call customExcel.ExcelOpen()
                                     Else
                                         MessageBox.Show("番号の書き出しは完了しています。",
                                                                     "注意", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
