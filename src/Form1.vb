@@ -241,7 +241,7 @@ Public Class Form1
         Dim jdg_j As Integer
         Dim cc2 As Integer
         Dim Cd_i As Integer
-        Dim An_i As Integer
+        Dim Nm_i As Integer
         Dim Ag_Num As Integer
 
         sArrayC = System.IO.File.ReadAllLines(sFilePathC, System.Text.Encoding.Default)
@@ -450,7 +450,7 @@ Public Class Form1
         '========建具記号のスキャン==========
         LoopNum = 0
         Cd_i = 0
-        An_i = 0
+        Nm_i = 0
         Ag_Num = 0
         For cc2 = 0 To UBound(stCircle)
             CirCntPntX = stCircle(cc2).ptX
@@ -516,7 +516,7 @@ Public Class Form1
                         If iChk = 0 And Pc_Ln < (stCircle(cc2).Radius * 1.2) And CrssPntX < CirCntPntX And IsNumeric(Strings.Left(stMoji(jdg_i).EchMoji, 1)) Then
                             '建具番号を特定し、配列に登録する。
                             stKigou(LoopNum).Number = stMoji(jdg_i).EchMoji
-                            An_i = An_i + 1
+                            Nm_i = Nm_i + 1
                         End If
                     Next
                     LoopNum = LoopNum + 1
@@ -528,7 +528,7 @@ Public Class Form1
         ReDim Preserve stKigou(LoopNum - 1)
         KigoNum = LoopNum
         CoodNum = Cd_i
-        NumberNum = An_i
+        NumberNum = Nm_i
         '==========初期設定====終了===========
         If LoopNum = 0 Then
             MessageBox.Show("建具記号が選択されていません。" &
@@ -540,7 +540,7 @@ Public Class Form1
         MessageBox.Show("以下の建具記号が選択されました。" &
                                 vbCrLf & vbCrLf &
                                 "　①建具略号：" & Cd_i & "個" & vbCrLf &
-                                "　②建具番号：" & An_i & "個" & vbCrLf &
+                                "　②建具番号：" & Nm_i & "個" & vbCrLf &
                                 "　③建具注釈：" & Ag_Num & "個" & vbCrLf &
                                 vbCrLf & "（参考）類似図形数：" & KigoNum,
                                 "通知")
