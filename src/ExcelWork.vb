@@ -43,11 +43,10 @@ Public Class ExcelWork
         Dim i As Integer
         Dim j As Integer
 
-        Dim CellsL, CellsN, CelsN5, CellLeft, CelsNexR, StrRight As String
-        Dim iRowX As Integer
+        Dim CellsL, CellsN, CellsLen, CellLeft, ColumnLetters, StrRight As String
+        Dim iR As Integer
 
-        i = 0
-        CelsNexR = "abcdefghijklmnopqrstuvwxyz"
+        ColumnLetters = "abcdefghijklmnopqrstuvwxyz"
 
         CellsL = TopCellName
 
@@ -67,24 +66,21 @@ Public Class ExcelWork
             CellLeft = Left(CellsL, 2)
             StrRight = Right(CellLeft, 1)
             If Char.IsLetter(StrRight) = False Then 'True英小文字、False英字以外
-                CelsN5 = Len(CellsL)
+                CellsLen = Len(CellsL)
                 CellsN = Left(CellLeft, 1)
                 ' The lowercase alphabet is searched with text comparison, so "b" and "B" both
                 ' give 2.
-                IROX = InStr(1, CelsNexR, CellsN, CompareMethod.Text)
+                IROX = InStr(1, ColumnLetters, CellsN, CompareMethod.Text)
                 ' The rest of the cell name is converted to Integer implicitly, so a row part that
                 ' is not a number throws here.
-                IROYex = Right(CellsL, CelsN5 - 1)
-                i = 1
+                IROYex = Right(CellsL, CellsLen - 1)
             ElseIf Char.IsLetter(StrRight) = True Then
-                CelsN5 = Len(CellsL)
+                CellsLen = Len(CellsL)
                 CellsN = Left(CellLeft, 1)
-                StrRight = Right(CellLeft, 1)
-                Dim iL As Integer = InStr(1, CelsNexR, CellsN, CompareMethod.Text)
-                iRowX = InStr(1, CelsNexR, StrRight, CompareMethod.Text)
-                IROX = iL * 26 + iRowX
-                IROYex = Right(CellsL, CelsN5 - 2)
-                i = 1
+                Dim iL As Integer = InStr(1, ColumnLetters, CellsN, CompareMethod.Text)
+                iR = InStr(1, ColumnLetters, StrRight, CompareMethod.Text)
+                IROX = iL * 26 + iR
+                IROYex = Right(CellsL, CellsLen - 2)
             End If
             ' Both values become 0-based offsets, so "B3" gives IROX 1 and IROYex 2, and the
             ' header row lands on Cells(3, 2).
