@@ -242,9 +242,6 @@ Public Class ExcelWork
         Dim XlSheet As Microsoft.Office.Interop.Excel.Worksheet
         Dim XlRng As Microsoft.Office.Interop.Excel.Range = Nothing
 
-        Dim j As Integer = 0
-        Dim i As Integer = 0
-
         XlApp = New Microsoft.Office.Interop.Excel.Application()
         XlApp.DisplayAlerts = True
         XlBooks = XlApp.Workbooks
@@ -262,10 +259,9 @@ Public Class ExcelWork
             .Range(.Cells(1, 1), .Cells(1 + iRow + 1, 4)).UnMerge()
             .Range(.Cells(1, 1), .Cells(1 + iRow + 1, 4)).EntireColumn.ColumnWidth = 9
             If ReadFlg = True Then
-                ' i and j stay 0 here, so this is the same A1-based block as the lines around it.
-                .Range(.Cells(1 + i, 1 + j), .Cells(1 + iRow + i + 1, 4 + j)).Borders.LineStyle = XlLineStyle.xlContinuous
+                .Range(.Cells(1, 1), .Cells(1 + iRow + 1, 4)).Borders.LineStyle = XlLineStyle.xlContinuous
             ElseIf ReadFlg = False Then
-                .Range(.Cells(1 + i, 1 + j), .Cells(1 + iRow + i + 1, 3 + j)).Borders.LineStyle = XlLineStyle.xlContinuous
+                .Range(.Cells(1, 1), .Cells(1 + iRow + 1, 3)).Borders.LineStyle = XlLineStyle.xlContinuous
             End If
             .Range(.Cells(1, 1), .Cells(1 + iRow + 1, 4)).HorizontalAlignment = Excel.Constants.xlLeft
             .Range(.Cells(1, 1), .Cells(1 + iRow + 1, 4)).IndentLevel = 1
@@ -284,14 +280,14 @@ Public Class ExcelWork
 
             For k As Integer = 0 To iRow
                 If ReadFlg = True Then
-                    .Range(.Cells(2 + k + i, 1 + j), .Cells(2 + k + i, 1 + j)).Value = stKigou3(k).Code
-                    .Range(.Cells(2 + k + i, 2 + j), .Cells(2 + k + i, 2 + j)).Value = stKigou3(k).Number
-                    .Range(.Cells(2 + k + i, 3 + j), .Cells(2 + k + i, 3 + j)).Value = stKigou3(k).Annot
-                    .Range(.Cells(2 + k + i, 4 + j), .Cells(2 + k + i, 4 + j)).Value = stKigou3(k).DplNum + 1
+                    .Range(.Cells(2 + k, 1), .Cells(2 + k, 1)).Value = stKigou3(k).Code
+                    .Range(.Cells(2 + k, 2), .Cells(2 + k, 2)).Value = stKigou3(k).Number
+                    .Range(.Cells(2 + k, 3), .Cells(2 + k, 3)).Value = stKigou3(k).Annot
+                    .Range(.Cells(2 + k, 4), .Cells(2 + k, 4)).Value = stKigou3(k).DplNum + 1
                 Else
-                    .Range(.Cells(2 + k + i, 1 + j), .Cells(2 + k + i, 1 + j)).Value = stKigou2(k).Code
-                    .Range(.Cells(2 + k + i, 2 + j), .Cells(2 + k + i, 2 + j)).Value = stKigou2(k).Number
-                    .Range(.Cells(2 + k + i, 3 + j), .Cells(2 + k + i, 3 + j)).Value = stKigou2(k).Annot
+                    .Range(.Cells(2 + k, 1), .Cells(2 + k, 1)).Value = stKigou2(k).Code
+                    .Range(.Cells(2 + k, 2), .Cells(2 + k, 2)).Value = stKigou2(k).Number
+                    .Range(.Cells(2 + k, 3), .Cells(2 + k, 3)).Value = stKigou2(k).Annot
                 End If
             Next
 
